@@ -23,7 +23,7 @@ Namespace QBFC5Lib
     End Class
 
     Public Class IQBStringType
-        Public Value As String
+        Friend Value As String
 
         Public Sub SetValue(text As String)
             Value = text
@@ -35,7 +35,7 @@ Namespace QBFC5Lib
     End Class
 
     Public Class IMsgSetRequest
-        Public Version As String
+        Friend Version As String
         Private ReadOnly Requests As New List(Of ICustomerAdd)
 
         Public Function AppendCustomerAddRq() As ICustomerAdd
