@@ -98,7 +98,7 @@ Public Class CustomerAddWebForm
         responseMsgSet = sessionManager.ToMsgSetResponse(iQBResp, "US", 2, 0)
 
         'Understand and Process the XML Response
-        Dim ReponseOutput As New StringBuilder
+        Dim ResponseOutput As New StringBuilder
         ' Only one request was appended, so exactly one response is expected. Otherwise nothing is
         ' shown.
         If responseMsgSet.ResponseList.Count = 1 Then
@@ -108,7 +108,7 @@ Public Class CustomerAddWebForm
             iStatusCode = oResponse.StatusCode
             Dim iStatusMsg As String
             iStatusMsg = oResponse.StatusMessage
-            ReponseOutput.AppendFormat("statusCode = {0}, statusMessage = {1}", CStr(iStatusCode), Server.HtmlEncode(iStatusMsg))
+            ResponseOutput.AppendFormat("statusCode = {0}, statusMessage = {1}", CStr(iStatusCode), Server.HtmlEncode(iStatusMsg))
             'Perform Operations on the Body of a Response depending on the Operation Specified
             Dim CustomerAdded As QBFC5Lib.ICustomerRet
             ' Detail can be Nothing, for example on an error status. Then only the status line is
@@ -120,17 +120,17 @@ Public Class CustomerAddWebForm
                 Dim CustomerAddedFullName As String
                 CustomerAddedFullName = CustomerAdded.FullName.GetValue()
 
-                ReponseOutput.AppendFormat(vbCrLf & "<BR> Customer ListID = {0} " & "<BR> Customer FullName={1}", Server.HtmlEncode(CustomerAddedListID), Server.HtmlEncode(CustomerAddedFullName))
+                ResponseOutput.AppendFormat(vbCrLf & "<BR> Customer ListID = {0} " & "<BR> Customer FullName={1}", Server.HtmlEncode(CustomerAddedListID), Server.HtmlEncode(CustomerAddedFullName))
                 ' Phone is only returned when the record has one.
                 If (CustomerAdded.Phone Is Nothing = False) Then
                     Dim CustomerPhoneNumber As String
                     CustomerPhoneNumber = CustomerAdded.Phone.GetValue
-                    ReponseOutput.AppendFormat("<BR> Customer Phone = {0}", Server.HtmlEncode(CustomerPhoneNumber))
+                    ResponseOutput.AppendFormat("<BR> Customer Phone = {0}", Server.HtmlEncode(CustomerPhoneNumber))
                 End If
 
             End If
 
-            XMLResponse.Text = ReponseOutput.ToString
+            XMLResponse.Text = ResponseOutput.ToString
 
         End If 'end of response message scan
 
