@@ -77,7 +77,7 @@ Public Class CustomerAddWebForm
         Catch e1 As Exception
 
             ' The description is HTML-encoded because the label writes its text as raw HTML.
-            XMLResponse.Text = (Hex(Err.Number).ToString & ": " & Server.HtmlEncode(Err.Description))
+            XMLResponse.Text = (Hex(Err.Number) & ": " & Server.HtmlEncode(Err.Description))
 
         Finally
             ' The session is ended only if BeginSession returned a ticket. It is ended before the
@@ -108,7 +108,7 @@ Public Class CustomerAddWebForm
             iStatusCode = oResponse.StatusCode
             Dim iStatusMsg As String
             iStatusMsg = oResponse.StatusMessage
-            ResponseOutput.AppendFormat("statusCode = {0}, statusMessage = {1}", CStr(iStatusCode), Server.HtmlEncode(iStatusMsg))
+            ResponseOutput.AppendFormat("statusCode = {0}, statusMessage = {1}", iStatusCode, Server.HtmlEncode(iStatusMsg))
             'Perform Operations on the Body of a Response depending on the Operation Specified
             Dim CustomerAdded As QBFC5Lib.ICustomerRet
             ' Detail can be Nothing, for example on an error status. Then only the status line is
